@@ -1285,11 +1285,12 @@ namespace calc
 				// there.
 				if(_n == Pause) break; // конец выполнения частичной программы
 			}
-			// At Stop the stack is not popped and Result keeps its previous value; OPN_Clear in
-			// Work sets it to 0 first.
+			// At Stop a value left on the stack becomes Result, as at a Pause; after a trailing ';'
+			// the stack is empty and Result keeps the last part's value.
 			if(_n == Stop)
 			{
 				Program_End = true;
+				if(stack.Count > 0) Result = stack.Pop();
 				return SetError(OK,SP);
 			}
 
@@ -1469,9 +1470,9 @@ namespace calc
 				
 				try
 				{
-					// Operators still stacked at the end are popped here without being written to
-					// Prog.
+					// Operators still stacked at the end are written to Prog, as before a Pause.
 					e = Env.Pop(); // выталкиваем остатки из врем. табл.
+					Prog[SP_Compile++] = e;
 				}
 				catch(InvalidOperationException)
 				{
