@@ -26,9 +26,13 @@ namespace Calculator
             }
             else
             {
-                double num1 = Convert.ToDouble(args[0]);
+                double num1, num2;
+                if (!double.TryParse(args[0], out num1) | !double.TryParse(args[2], out num2))
+                {
+                    Console.WriteLine("参数不是数字, 请重试");
+                    return 1;
+                }
                 string sign = args[1];
-                double num2 = Convert.ToDouble(args[2]);
                 // Each operator accepts one symbol and several word forms; "x" stands for multiply
                 // rather than "*", since a bare asterisk is expanded by many shells.
                 if (sign == "+" | sign == "加" | sign == "add" | sign == "p")

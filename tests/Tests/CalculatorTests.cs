@@ -43,6 +43,7 @@ namespace Tests
             Assert.Equal((1, "参数不足, 请重试"), Run("3", "+"));
             Assert.Equal((1, "参数过多, 请重试"), Run("3", "+", "4", "5"));
             Assert.Equal((1, "未知符号, 请重试"), Run("3", "*", "4"));
+            Assert.Equal((1, "参数不是数字, 请重试"), Run("3", "+", "four"));
         }
     }
 }
