@@ -270,9 +270,10 @@ namespace calc
 				}
 				break;
 			}
+			_j = i - _i; // длина имени, также когда имя стоит в конце строки
 			try
 			{
-				sc = _s[i]; // символ за концом строки
+				sc = i < ln ? _s[i] : 0u; // символ за концом строки (0 в конце строки)
 			}
 			catch(IndexOutOfRangeException)
 			{
@@ -312,7 +313,7 @@ namespace calc
 			}
 			try
 			{
-				sc = _s[i]; // символ за концом строки
+				sc = i < ln ? _s[i] : 0u; // символ за концом строки (0 в конце строки)
 			}
 			catch(IndexOutOfRangeException)
 			{
@@ -376,7 +377,7 @@ namespace calc
 				_rn = Convert.ToDouble(s);
 				err = true;
 			}
-			catch(FormatException)
+			catch(Exception ex) when (ex is FormatException || ex is OverflowException)
 			{
 				error = Number_Error; // Ошибка в числе
 				err = false;
@@ -540,7 +541,7 @@ namespace calc
 						i = i + j-1; // продвигаем итератор входной строки
 						try
 						{
-							c = ss[i+1]; // символ после имени переменной
+							c = i + 1 < ln ? ss[i+1] : 0u; // символ после имени переменной (0 в конце строки)
 						}
 						catch(InvalidOperationException)
 						{

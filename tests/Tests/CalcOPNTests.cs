@@ -30,6 +30,9 @@ namespace Tests
             Assert.Equal(CalcOPN.OK, calc.Continue());
             Assert.Equal(12, calc.Result);
             Assert.True(calc.Program_End);
+            Assert.Equal(5, calc.Eval("a=5;2*a"));
+            calc.Continue();
+            Assert.Equal(10, calc.Result);
         }
 
         [Fact]
