@@ -3,6 +3,7 @@ Imports org.mariuszgromada.math.mxparser
 Namespace CALC
     Partial Public Class SmartCalculator : Inherits Form
         Private lastResult As Double = 0.0
+        Private ansValue As Double = 0.0
         Private lastExpression As String
         ''' <summary>
         ''' The text array and the insert array below are parallel: the insert at index i is what
@@ -71,7 +72,10 @@ Namespace CALC
                                               inputBox.Clear()
                                               resultLabel.Text = "0"
                                           ElseIf buttonTexts(index) = "=" Then
-                                              inputBox.Text = resultLabel.Text
+                                              ' When the label shows lastResult, its full value is copied, not the
+                                              ' text that the label rounds to five decimals.
+                                              Dim shown As String = lastResult.ToString("0.#####", System.Globalization.CultureInfo.InvariantCulture)
+                                              inputBox.Text = If(resultLabel.Text = shown, lastResult.ToString("R", System.Globalization.CultureInfo.InvariantCulture), resultLabel.Text)
                                           Else
                                               If insertValue.EndsWith("(") Then
                                                   ' Functions are inserted with their closing
@@ -100,9 +104,12 @@ Namespace CALC
             Try
                 Dim mathExpr As String = inputBox.Text
                 ' Without this check, the 500 ms timer would evaluate unchanged input on every
-                ' tick. Input containing "Ans" would then change each time, because every
-                ' evaluation updates lastResult.
+                ' tick.
                 If String.Equals(mathExpr, lastExpression) Then Return
+                ' Ans keeps its value while the input is typed on or erased back, so the partial
+                ' results of the expression being typed don't change it. An empty or replaced input
+                ' starts a new expression, and Ans then takes the last result.
+                If lastExpression Is Nothing OrElse mathExpr.Trim() = "" OrElse Not (mathExpr.StartsWith(lastExpression) OrElse lastExpression.StartsWith(mathExpr)) Then ansValue = lastResult
                 lastExpression = mathExpr
                 If mathExpr Is Nothing OrElse mathExpr.Trim() = "" Then
                     resultLabel.Text = "0"
@@ -111,7 +118,7 @@ Namespace CALC
 
                 ' "Ans" must be replaced before the percent rewrite so that "Ans%20" can match the
                 ' pattern. Invariant culture keeps "." as the decimal point for the parser.
-                mathExpr = mathExpr.Replace("Ans", lastResult.ToString(System.Globalization.CultureInfo.InvariantCulture))
+                mathExpr = mathExpr.Replace("Ans", ansValue.ToString(System.Globalization.CultureInfo.InvariantCulture))
                 ' "50%20" becomes "(50 / 100) * 20", which is 10. A "%" with no number on both
                 ' sides is left unchanged.
                 mathExpr = System.Text.RegularExpressions.Regex.Replace(mathExpr, "(\d+(\.\d+)?)\s*%\s*(\d+(\.\d+)?)", "($1 / 100) * $3")
@@ -121,8 +128,8 @@ Namespace CALC
                 If Double.IsNaN(result) Then
                     resultLabel.Text = "0"
                 Else
-                    ' Shows at most five decimals, so 1/3 shows "0.33333". Invariant culture keeps
-                    ' the text valid input when "=" copies it back.
+                    ' Shows at most five decimals, so 1/3 shows "0.33333", with "." as the decimal
+                    ' point; "=" copies the full value in lastResult.
                     resultLabel.Text = result.ToString("0.#####", System.Globalization.CultureInfo.InvariantCulture)
                     lastResult = result
                 End If

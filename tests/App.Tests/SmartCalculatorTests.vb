@@ -68,6 +68,7 @@ Public Class SmartCalculatorTests
     Public Sub AnsStandsForTheLastResult()
         Typed("2+3*4")
         Assert.Equal("28", Typed("Ans*2"))
+        Assert.Equal("322", Typed("Ans*23"))
     End Sub
 
     <Fact>
@@ -88,5 +89,8 @@ Public Class SmartCalculatorTests
         Typed("2+3*4")
         Click("=")
         Assert.Equal("14", input.Text)
+        Typed("1/1000000")
+        Click("=")
+        Assert.Equal("1", Typed(input.Text & "*1000000"))
     End Sub
 End Class
