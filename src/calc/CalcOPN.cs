@@ -393,7 +393,6 @@ namespace calc
 			uint c; // код символа
 			int j = 0;
 			double r = 0;
-			string s = "";
 			string vs = "";
 			string funs = "";
 			uint RegAdrInd = 0;
@@ -620,7 +619,7 @@ namespace calc
 							}
 							// OldToken is reset to the separator class so the next argument may
 							// start with a number, name or sign.
-							Token[SP_Token++] = Comma; OldToken = 0;
+							Token[SP_Token++] = Comma; OldToken = OldTokenSeparator;
 							break;
 						case 59 : // ; - пауза
 							// A ';' directly after '=' would leave the assignment without a value.
@@ -630,7 +629,7 @@ namespace calc
 								SP_Er_Str = i;
 								return;
 							}
-							Token[SP_Token++] = Pause; OldToken = 0;
+							Token[SP_Token++] = Pause; OldToken = OldTokenSeparator;
 							break;
 						case 40 : // ( - левая скобка
 							if(OldToken == OldTokenNumber)
@@ -640,7 +639,7 @@ namespace calc
 								return;
 							}
 							Level_LB++;
-							Token[SP_Token++] = LB; OldToken = 0; break;
+							Token[SP_Token++] = LB; OldToken = OldTokenSeparator; break;
 						case 41  : // ) - правая скобка
 							// When the depth returns to zero this ')' closes a function call; for
 							// plain brackets outside a function the stacks are empty and the
@@ -796,9 +795,9 @@ namespace calc
 		public double Eval(string _in_s)
 		{
 			in_s = _in_s;
-			error = 0;
+			error = OK;
 			StrToToken();
-			if(error != 0)// OK
+			if(error != OK)
 			{
 				// Error_Str holds the input up to and including the character where the error was
 				// found.
@@ -806,7 +805,7 @@ namespace calc
 				return Result;
 			}
 			Compile();
-			if(error != 0) // OK
+			if(error != OK)
 			{
 				Error_Str = in_s.Substring(0,SP_Er_Str + 1);
 				return Result;
@@ -854,7 +853,7 @@ namespace calc
 		public void OPN_Clear()
 		{
 			SP = 0;
-			error = 0;
+			error = OK;
 			Result = 0;
 			Program_End = false;
 		}
@@ -934,7 +933,7 @@ namespace calc
 			// Continue always starts from an empty stack, so values are not carried across a ';'
 			// pause.
 			stack.Clear(); // сброс стека
-			error = 0;
+			error = OK;
 			uint _n;
 			// Runs from SP until Stop; a Pause also ends the loop after SP has moved past it, so a
 			// later Continue resumes at the next part.
