@@ -280,9 +280,8 @@ namespace calc
 				error = Error_Trans; // Ошибка трансляции
 				return err;
 			}
-			// MProc is 40, the character code of '(' , so a letter run followed by '(' is rejected
-			// here and left to IsTokenFunction.
-			if(sc == MProc) return err; // это имя функции
+			// A letter run followed by '(' is rejected here and left to IsTokenFunction.
+			if(sc == '(') return err; // это имя функции
 			_sv = _s.Substring(_i,_j); // получаем строку функции
 			err = true;
 			return err;
@@ -320,9 +319,9 @@ namespace calc
 				error = Error_Trans; // Ошибка трансляции
 				return err;
 			}
-			// Same test as in IsTokenVariable: only a name directly followed by '(' (code 40,
-			// equal to MProc) is a function name.
-			if(sc != MProc) return err; // это не имя функции
+			// Same test as in IsTokenVariable: only a name directly followed by '(' is a function
+			// name.
+			if(sc != '(') return err; // это не имя функции
 			_sf = _s.Substring(_i,_j); // получаем строку функции
 			err = true;
 			return err;
@@ -359,10 +358,9 @@ namespace calc
 							error = Error_Trans; // Ошибка трансляции
 							return err;
 						}
-						// Pause (45) and RB (43) are compared as character codes here, so they
-						// match '-' and '+' after an 'e'; this pulls the exponent sign into the
+						// A '-' or '+' after an 'e' is the exponent's sign and is pulled into the
 						// number, e.g. "1e-5" is read as one literal.
-						if(sc == Pause || sc == RB)
+						if(sc == '-' || sc == '+')
 						{
 							i++;
 						}
