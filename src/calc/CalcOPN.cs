@@ -213,14 +213,14 @@ namespace calc
 		// Проверка является ли элемент строкой комментариев
 		bool IsTokenComment(string _s,int _i,out int _j)
 		{
-			bool err = false;
+			bool found = false;
 			_j = 0;
 			int ln = _s.Length;
 			int i = _i;
 			// ComStart and ComEnd are the codes of '{' and '}'.
 			if(_s[i] == ComStart)
 			{
-				err = true;
+				found = true;
 				// Skips up to and including the closing '}'; if the comment is never closed the
 				// loop stops at the end of the string.
 				while(_s[i] != ComEnd)
@@ -235,7 +235,7 @@ namespace calc
 
 			}
 			
-			return err;
+			return found;
 		}
 		
 		//---------------------------------------
@@ -251,13 +251,13 @@ namespace calc
 		bool IsTokenVariable(string _s,int _i,out int _j,out string _sv)
 		{
 			uint c,sc;
-			bool err = false;
+			bool found = false;
 			_sv = "";
 			_j = 0;
 			int i,ln;
 			ln = _s.Length; // длина входной строки
 			c = _s[_i];
-			if (!IsTokenLetter(c)) return err; // если первый символ не буквенный => выход
+			if (!IsTokenLetter(c)) return found; // если первый символ не буквенный => выход
 			for (i = _i + 1; i < ln; i++) // цикл по всем символам
 			{
 				c = _s[i]; // очередной символ
@@ -278,13 +278,13 @@ namespace calc
 			catch(IndexOutOfRangeException)
 			{
 				error = Error_Trans; // Ошибка трансляции
-				return err;
+				return found;
 			}
 			// A letter run followed by '(' is rejected here and left to IsTokenFunction.
-			if(sc == '(') return err; // это имя функции
+			if(sc == '(') return found; // это имя функции
 			_sv = _s.Substring(_i,_j); // получаем строку функции
-			err = true;
-			return err;
+			found = true;
+			return found;
 		}
 
 		//---------------------------------------
@@ -292,14 +292,14 @@ namespace calc
 		bool IsTokenFunction(string _s,int _i,out int _j,out string _sf)
 		{
 			uint c,sc;
-			bool err = false;
+			bool found = false;
 			_sf = "";
 			_j = 0;
 			int i,ln;
 			ln = _s.Length; // длина входной строки
 			c = _s[_i];
 			// Function names are Latin only, unlike variable names, which may also be Cyrillic.
-			if (c < 97 || c > 122) return err; // если первый символ не функционального типа => выход
+			if (c < 97 || c > 122) return found; // если первый символ не функционального типа => выход
 			for (i = _i + 1; i < ln; i++) // цикл по всем символам
 			{
 				c = _s[i]; // очередной символ
@@ -317,14 +317,14 @@ namespace calc
 			catch(IndexOutOfRangeException)
 			{
 				error = Error_Trans; // Ошибка трансляции
-				return err;
+				return found;
 			}
 			// Same test as in IsTokenVariable: only a name directly followed by '(' is a function
 			// name.
-			if(sc != '(') return err; // это не имя функции
+			if(sc != '(') return found; // это не имя функции
 			_sf = _s.Substring(_i,_j); // получаем строку функции
-			err = true;
-			return err;
+			found = true;
+			return found;
 		}
 
 		
@@ -333,14 +333,14 @@ namespace calc
 		bool IsTokenNumber(string _s,int _i,out int _j,out double _rn)
 		{
 			uint c,sc; // код символа
-			bool err = false;
+			bool found = false;
 			_rn = 0;
 			_j = 0; // длина введенного числа
 			int i;
 			int ln;
 			ln = _s.Length; // длина входной строки
 			c = _s[_i];
-			if (c < 48 || c > 57) return err; // если первый символ не цифра => выход
+			if (c < 48 || c > 57) return found; // если первый символ не цифра => выход
 			// идем по строке
 			for (i = _i; i < ln; i++)
 			{
@@ -356,7 +356,7 @@ namespace calc
 						catch(IndexOutOfRangeException)
 						{
 							error = Error_Trans; // Ошибка трансляции
-							return err;
+							return found;
 						}
 						// A '-' or '+' after an 'e' is the exponent's sign and is pulled into the
 						// number, e.g. "1e-5" is read as one literal.
@@ -373,14 +373,14 @@ namespace calc
 			try		
 			{
 				_rn = Convert.ToDouble(s);
-				err = true;
+				found = true;
 			}
 			catch(Exception ex) when (ex is FormatException || ex is OverflowException)
 			{
 				error = Number_Error; // Ошибка в числе
-				err = false;
+				found = false;
 			}
-			return err;
+			return found;
 		}
 		
 		//---------------
@@ -550,24 +550,24 @@ namespace calc
 						// the counters only advance when '=' itself is handled.
 						if(c == 61)
 						{// после этой переменной идет символ =
-							bool err = false;
+							bool known = false;
 							for(j = 0; j < RegN;j++)
 							{
 								if(vs == Var[j])
 								{// если был символ =, но эта переменная уже была использована, 
 									// то запишем ее в тот же регистр
 									RegAdrInd = Var_Index[j];
-									err = true;
+									known = true;
 									break;
 								}
 							}
-							if(err) continue;
+							if(known) continue;
 							Var[SP_Var] = vs; // пишем имя переменной в таблицу строк переменных
 							continue;
 						}
 						// после переменной НЕТ символа = (это чтение переменной)
 						// проверяем была ли уже использована эта переменная
-						bool f = false;
+						bool found = false;
 						// A name read without '=' must have been assigned earlier in the same
 						// input, otherwise it is a Variable_Error.
 						for(j = 0; j < RegN; j++)
@@ -575,11 +575,11 @@ namespace calc
 							if(vs == Var[j])
 							{
 								Token[SP_Token++] = RCL | Var_Index[j];
-								f = true;
+								found = true;
 								break;
 							}
 						}
-						if(f)continue;
+						if(found)continue;
 						// неправильное имя переменной
 						error = Variable_Error;
 						SP_Er_Str = i;
