@@ -18,28 +18,19 @@ namespace WindowsApplication1
 
 		private void Button1_Click_1(System.Object sender, System.EventArgs e)
 		{
-            string _f, _c;
-            _f = f.Text;
-			_c = Conversions.ToString((Conversions.ToDouble(_f) - 32) * (5.0 / 9));
-			c.Text = _c;
+			c.Text = Conversions.ToString((Conversions.ToDouble(f.Text) - 32) * (5.0 / 9));
 		}
 
 		private void Button2_Click(System.Object sender, System.EventArgs e)
 		{
-            string _c2, _f2;
-            _c2 = this.c2.Text;
-			_f2 = Conversions.ToString(Conversions.ToDouble(_c2) * 1.8 + 32);
-			this.f2.Text = _f2;
+			this.f2.Text = Conversions.ToString(Conversions.ToDouble(this.c2.Text) * 1.8 + 32);
 		}
 
 		private void f_TextChanged(System.Object sender, System.EventArgs e)
 		{
 			// Val reads the leading number and returns 0 for empty or non-numeric text, so typing
 			// never throws. For example, "212" gives 100.
-			double num1 = Conversion.Val(f.Text);
-            double _c;
-            _c = (num1 - 32) * (5.0 / 9);
-			c.Text = Conversions.ToString(_c);
+			c.Text = Conversions.ToString((Conversion.Val(f.Text) - 32) * (5.0 / 9));
 			
             // Empty text still gets through Val as 0 and shows about -17.78, so this check must
             // stay after that assignment for the result to end up blank.
@@ -52,10 +43,7 @@ namespace WindowsApplication1
 		{
 			// Same Val parsing as above. For example, "100" gives 212, and empty gives 32 until
 			// the check below clears it.
-			double num1 = Conversion.Val(c2.Text);
-            double _f;
-            _f = num1 * 1.8 + 32;
-			f2.Text = Conversions.ToString(_f);
+			f2.Text = Conversions.ToString(Conversion.Val(c2.Text) * 1.8 + 32);
 			
             if (this.c2.Text == "") {
 				this.f2.Text = "";
