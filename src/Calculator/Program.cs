@@ -27,7 +27,7 @@ namespace Calculator
             else
             {
                 double num1, num2;
-                if (!double.TryParse(args[0], out num1) | !double.TryParse(args[2], out num2))
+                if (!double.TryParse(args[0], out num1) || !double.TryParse(args[2], out num2))
                 {
                     Console.WriteLine("参数不是数字, 请重试");
                     return 1;
@@ -35,13 +35,13 @@ namespace Calculator
                 string sign = args[1];
                 // Each operator accepts one symbol and several word forms; "x" stands for multiply
                 // rather than "*", since a bare asterisk is expanded by many shells.
-                if (sign == "+" | sign == "加" | sign == "add" | sign == "p")
+                if (sign == "+" || sign == "加" || sign == "add" || sign == "p")
                     Console.WriteLine((num1 + num2).ToString("F2"));
-                else if (sign == "x" | sign == "乘" | sign == "m")
+                else if (sign == "x" || sign == "乘" || sign == "m")
                     Console.WriteLine((num1 * num2).ToString("F2"));
-                else if (sign == "/" | sign == "除" | sign == "d")
+                else if (sign == "/" || sign == "除" || sign == "d")
                     Console.WriteLine((num1 / num2).ToString("F2"));
-                else if (sign == "-" | sign == "减" | sign == "s")
+                else if (sign == "-" || sign == "减" || sign == "s")
                     Console.WriteLine((num1 - num2).ToString("F2"));
                 else
                 {
